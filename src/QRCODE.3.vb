@@ -110,7 +110,7 @@ Partial Module QRCODE
             shuzu((i - 1) / 8) = jz(Mid(shuju, i, 8), 2, 10)
         Next
 
-        ReDim miyue(bbzrl(j - 1) / (mkmz(ec_level, j - 1)) - 1, mkmz(ec_level, j - 1) - sjmz(ec_level, j - 1) - 1)
+        ReDim miyue(jcmk(ec_level, j - 1) + (bbzrl(j - 1) - CShort(Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1)))) / (mkmz(ec_level, j - 1) + 1) - 1, mkmz(ec_level, j - 1) - sjmz(ec_level, j - 1) - 1)
 
         If bbzrl(j - 1) = CShort(Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1))) Then
             layer = jcmk(ec_level, j - 1) - 1

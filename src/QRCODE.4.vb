@@ -1,4 +1,3 @@
-Imports MBarcode.Form1
 Imports MBarcode.classvar
 Partial Module QRCODE
 

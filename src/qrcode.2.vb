@@ -1,24 +1,5 @@
 Partial Module QRCODE
 
-    Private jiucuo10() As Byte
-    Private jiucuo13() As Byte
-    Private jiucuo15() As Byte
-    Private jiucuo16() As Byte
-    Private jiucuo17() As Byte
-    Private jiucuo18() As Byte
-    Private jiucuo20() As Byte
-    Private jiucuo22() As Byte
-    Private jiucuo24() As Byte
-    Private jiucuo26() As Byte
-    Private jiucuo28() As Byte
-    Private jiucuo30() As Byte
-    Private jiucuo32() As Byte
-    Private jiucuo34() As Byte
-    Private jiucuo36() As Byte
-    Private jiucuo40() As Byte
-    Private jiucuo42() As Byte
-    Private jiucuo44() As Byte
-    Private jiucuo46() As Byte
 
     Function jcdxs(ByVal n As Byte)
         ' An unlisted n returns a zero-filled array of n+1 entries; a listed n returns the shared
