@@ -85,7 +85,7 @@ Partial Module QRCODE
                     End If
                 Else
                     If shuzi(Mid(shuju, 1, c_mod), bl3) <> -1 Then
-                        bm(2, 0) = shuzi(Mid(shuju, 1, c_mod), bl4)
+                        bm(2, 0) = shuzi(Mid(shuju, 1, c_mod), bl3)
                     ElseIf zimushuzi(Mid(shuju, 1, c_mod), bl4) <> -1 Then
                         bm(2, 0) = zimushuzi(Mid(shuju, 1, c_mod), bl4)
                     Else
@@ -259,7 +259,7 @@ Partial Module QRCODE
                                 End If
                             Else
                                 If shuzi(Mid(shuju1, 1, c_mod), bl3) <> -1 Then
-                                    bm(2, i + 1) = bm(2, i) + shuzi(Mid(shuju1, 1, c_mod), bl4)
+                                    bm(2, i + 1) = bm(2, i) + shuzi(Mid(shuju1, 1, c_mod), bl3)
                                 ElseIf zimushuzi(Mid(shuju1, 1, c_mod), bl4) <> -1 Then
                                     bm(2, i + 1) = bm(2, i) + zimushuzi(Mid(shuju1, 1, c_mod), bl4)
                                 Else
@@ -382,7 +382,7 @@ Partial Module QRCODE
     ''' </summary>
     Public Function zimushuzi(ByVal shuju As String, ByVal n As Byte) As Integer
         If n = 0 Then
-            Dim key1 As String = "^[0-9A-Z|\$|%|\*|\+|\-|\.|\/|\:| ]{1,}"
+            Dim key1 As String = "^[0-9A-Z $%*+\-./:]{1,}"
             Dim re1 As New Regex(key1)
             If re1.IsMatch(shuju) Then
                 Return Len(re1.Match(shuju).ToString())
@@ -390,7 +390,7 @@ Partial Module QRCODE
                 Return 0
             End If
         Else
-            Dim key1 As String = "[0-9A-Z|\$|%|\*|\+|\-|\.|\/|\:| ]{" & n & ",}"
+            Dim key1 As String = "[0-9A-Z $%*+\-./:]{" & n & ",}"
             Dim re1 As New Regex(key1)
             If re1.IsMatch(shuju) Then
                 Return re1.Match(shuju).Index
