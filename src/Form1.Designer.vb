@@ -24,6 +24,9 @@ Partial Class Form1
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button5 = New System.Windows.Forms.Button()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+        Me.TextBox2 = New System.Windows.Forms.TextBox()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button3 = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -115,6 +118,30 @@ Partial Class Form1
         Me.Label2.Size = New System.Drawing.Size(200, 20)
         Me.Label2.TabIndex = 10
         '
+        'TextBox2
+        '
+        Me.TextBox2.Location = New System.Drawing.Point(280, 108)
+        Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.Size = New System.Drawing.Size(50, 20)
+        Me.TextBox2.TabIndex = 12
+        Me.TextBox2.Text = "90"
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(340, 106)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(70, 24)
+        Me.Button2.TabIndex = 13
+        Me.Button2.Text = "旋转"
+        '
+        'Button3
+        '
+        Me.Button3.Location = New System.Drawing.Point(420, 106)
+        Me.Button3.Name = "Button3"
+        Me.Button3.Size = New System.Drawing.Size(70, 24)
+        Me.Button3.TabIndex = 14
+        Me.Button3.Text = "打开"
+        '
         'PictureBox1
         '
         Me.PictureBox1.BackColor = System.Drawing.Color.White
@@ -139,6 +166,9 @@ Partial Class Form1
         Me.Controls.Add(Me.Button5)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.Button3)
         Me.Name = "Form1"
         Me.Text = "MBarcode"
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
@@ -158,4 +188,7 @@ Partial Class Form1
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button5 As System.Windows.Forms.Button
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
 End Class

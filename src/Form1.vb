@@ -27,4 +27,39 @@ Public Class Form1
                 End If
         End Select
     End Sub
+
+    ' Turns the picture last drawn or opened by the angle typed; a turned copy is never turned again.
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
+        If PictureBox1.Image Is Nothing Then Exit Sub
+        If PictureBox1.Image IsNot bmp Then bmps = PictureBox1.Image
+        bmpsize = Math.Sqrt(bmps.Width ^ 2 + bmps.Height ^ 2)
+        po = New PointF((bmpsize - bmps.Width) / 2, (bmpsize - bmps.Height) / 2)
+        jd = Val(TextBox2.Text)
+        tranmap()
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.Click
+        Using dlg As New SaveFileDialog With {.Filter = "PNG|*.png", .DefaultExt = "png"}
+            If dlg.ShowDialog() = DialogResult.OK Then baocun(dlg.FileName)
+        End Using
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button3.Click
+        Using dlg As New OpenFileDialog With {.Filter = "图片|*.png;*.bmp;*.jpg;*.jpeg;*.gif|*.*|*.*"}
+            If dlg.ShowDialog() = DialogResult.OK Then dakai(dlg.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>Saves the picture shown, made or turned, as PNG.</summary>
+    Public Sub baocun(ByVal lujing As String)
+        PictureBox1.Image.Save(lujing, Imaging.ImageFormat.Png)
+    End Sub
+
+    ''' <summary>Shows a picture file; the turn button and the reader then use it.</summary>
+    Public Sub dakai(ByVal lujing As String)
+        Using tu As Image = Image.FromFile(lujing)
+            PictureBox1.Image = New Bitmap(tu)
+        End Using
+        PictureBox1.SizeMode = If(PictureBox1.Image.Width > PictureBox1.Width, PictureBoxSizeMode.Zoom, PictureBoxSizeMode.Normal)
+    End Sub
 End Class
