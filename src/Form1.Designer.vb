@@ -27,6 +27,8 @@ Partial Class Form1
         Me.TextBox2 = New System.Windows.Forms.TextBox()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
+        Me.Button4 = New System.Windows.Forms.Button()
+        Me.TextBox5 = New System.Windows.Forms.TextBox()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -142,6 +144,23 @@ Partial Class Form1
         Me.Button3.TabIndex = 14
         Me.Button3.Text = "打开"
         '
+        'Button4
+        '
+        Me.Button4.Location = New System.Drawing.Point(500, 106)
+        Me.Button4.Name = "Button4"
+        Me.Button4.Size = New System.Drawing.Size(70, 24)
+        Me.Button4.TabIndex = 15
+        Me.Button4.Text = "解码"
+        '
+        'TextBox5
+        '
+        Me.TextBox5.Location = New System.Drawing.Point(12, 560)
+        Me.TextBox5.Multiline = True
+        Me.TextBox5.Name = "TextBox5"
+        Me.TextBox5.ReadOnly = True
+        Me.TextBox5.Size = New System.Drawing.Size(560, 60)
+        Me.TextBox5.TabIndex = 16
+        '
         'PictureBox1
         '
         Me.PictureBox1.BackColor = System.Drawing.Color.White
@@ -153,7 +172,7 @@ Partial Class Form1
         '
         'Form1
         '
-        Me.ClientSize = New System.Drawing.Size(584, 567)
+        Me.ClientSize = New System.Drawing.Size(584, 632)
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.ComboBox2)
         Me.Controls.Add(Me.ComboBox3)
@@ -169,6 +188,8 @@ Partial Class Form1
         Me.Controls.Add(Me.TextBox2)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button3)
+        Me.Controls.Add(Me.Button4)
+        Me.Controls.Add(Me.TextBox5)
         Me.Name = "Form1"
         Me.Text = "MBarcode"
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
@@ -191,4 +212,6 @@ Partial Class Form1
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
 End Class

@@ -50,6 +50,10 @@ Public Class Form1
         End Using
     End Sub
 
+    Private Sub Button4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button4.Click
+        jiema()
+    End Sub
+
     ''' <summary>Saves the picture shown, made or turned, as PNG.</summary>
     Public Sub baocun(ByVal lujing As String)
         PictureBox1.Image.Save(lujing, Imaging.ImageFormat.Png)

@@ -319,6 +319,128 @@ Partial Module QRCODE
 
 
 #Region "解码部分"   
+    ''' <summary>
+    ''' Samples a symbol drawn as draw2d draws it (dark modules on white, upright, any module size)
+    ''' and returns its codeword bits in the order datain writes them, with the mask undone; ec and
+    ''' ban get its EC level and version. Nothing when no symbol is found.
+    ''' </summary>
+    Public Function duqu(ByVal tu As Bitmap, ByRef ec As Integer, ByRef ban As Integer) As String
+        Dim x0 As Integer = -1
+        Dim y0, x1 As Integer
+        ' The first dark pixel, row by row, is the top-left corner of the top-left finder.
+        For y0 = 0 To tu.Height - 1
+            For x = 0 To tu.Width - 1
+                If tu.GetPixel(x, y0).GetBrightness() < 0.5 Then x0 = x : Exit For
+            Next
+            If x0 >= 0 Then Exit For
+        Next
+        If x0 < 0 Then Return Nothing
+        x1 = x0
+        Do While x1 + 1 < tu.Width AndAlso tu.GetPixel(x1 + 1, y0).GetBrightness() < 0.5
+            x1 += 1
+        Loop
+        ' The finder is 7 modules wide; the last dark pixel of its top row ends the symbol.
+        Dim v As Single = (x1 - x0 + 1) / 7
+        For x = tu.Width - 1 To x1 Step -1
+            If tu.GetPixel(x, y0).GetBrightness() < 0.5 Then x1 = x : Exit For
+        Next
+        Dim side As Integer = CInt((x1 - x0 + 1) / v)
+        If side < 21 Or side > 177 Or (side - 17) Mod 4 <> 0 Or y0 + x1 - x0 >= tu.Height Then Return Nothing
+        v = (x1 - x0 + 1) / side
+        Dim shuzu(side - 1, side - 1) As Boolean
+        For z = 0 To side - 1
+            For z1 = 0 To side - 1
+                shuzu(z, z1) = tu.GetPixel(CInt(Int(x0 + (z1 + 0.5) * v)), CInt(Int(y0 + (z + 0.5) * v))).GetBrightness() < 0.5
+            Next
+        Next
+        ' The three finders with their separators must be as gs2 draws them.
+        Dim biao(,) As Boolean = gs2(New Boolean(side - 1, side - 1) {})
+        For z = 0 To 7
+            For z1 = 0 To 7
+                If shuzu(z, z1) <> biao(z, z1) Or shuzu(z, side - 1 - z1) <> biao(z, side - 1 - z1) Or shuzu(side - 1 - z, z1) <> biao(side - 1 - z, z1) Then Return Nothing
+            Next
+        Next
+        ' Row 8 holds all 15 format bits: 1-8 in columns 0-8 but 6, 9-15 in the last seven columns.
+        Dim gg As String = ""
+        For w = 0 To side - 1
+            If (w < 9 And w <> 6) Or w > side - 8 Then gg &= If(shuzu(8, w) Xor Mid("101010000010010", Len(gg) + 1, 1) = "1", "1", "0")
+        Next
+        ec = Array.IndexOf(New String() {"01", "00", "11", "10"}, Left(gg, 2))
+        ban = (side - 17) \ 4
+        shuzu = yanmo(shuzu, Convert.ToByte(Mid(gg, 3, 3), 2))
+        Dim baoliu(side - 1, side - 1) As Boolean
+        baoliu = gs1(baoliu)
+        ' The strips of datain: two columns from the right edge, up and down in turn, column 6 skipped.
+        Dim wei As New System.Text.StringBuilder
+        Dim q1 As Integer = 2
+        For j = side - 1 To 1 Step -2
+            Dim shang As Boolean = ((j + 2) Mod 4) = q1
+            If j = 6 Then
+                j = 5
+                q1 = 1
+            End If
+            For zz = 0 To side - 1
+                Dim z As Integer = If(shang, side - 1 - zz, zz)
+                For z1 = j To j - 1 Step -1
+                    If Not baoliu(z, z1) Then wei.Append(If(shuzu(z, z1), "1", "0"))
+                Next
+            Next
+        Next
+        Return wei.ToString()
+    End Function
 
+    ''' <summary>
+    ''' Reads the symbol in Form1.PictureBox1 back to text in Form1.TextBox5: undoes data's block
+    ''' interleaving and hands each segment's data bits to qrdecode. No error correction.
+    ''' </summary>
+    Public Sub jiema()
+        Dim ec, ban As Integer
+        If Form1.PictureBox1.Image Is Nothing Then
+            MsgBox("没有图片！")
+            Exit Sub
+        End If
+        Dim wei As String = duqu(Form1.PictureBox1.Image, ec, ban)
+        If wei Is Nothing Then
+            MsgBox("未找到二维码！")
+            Exit Sub
+        End If
+        ' Codeword i of every block comes before codeword i+1; only the longer blocks, after the
+        ' first jcmk, have codeword sjmz.
+        Dim kuai As Integer = jcmk(ec, ban - 1) + (bbzrl(ban - 1) - CInt(jcmk(ec, ban - 1)) * mkmz(ec, ban - 1)) \ (mkmz(ec, ban - 1) + 1)
+        Dim kuaiwei(kuai - 1) As String
+        Dim p As Integer = 1
+        For i = 0 To sjmz(ec, ban - 1)
+            For n = 0 To kuai - 1
+                If i < sjmz(ec, ban - 1) Or n >= jcmk(ec, ban - 1) Then
+                    kuaiwei(n) &= Mid(wei, p, 8)
+                    p += 8
+                End If
+            Next
+        Next
+        Dim shuju As String = String.Join("", kuaiwei)
+        ' Character count widths of szms, zmsz, bazj and zwen for versions 1-9, 10-26 and 27-40.
+        Dim kuan(,) As Integer = {{10, 12, 14}, {9, 11, 13}, {8, 16, 16}, {8, 10, 12}}
+        Dim zu As Integer = If(ban < 10, 0, If(ban < 27, 1, 2))
+        Dim wenben As String = ""
+        p = 1
+        Do While p + 3 <= Len(shuju)
+            Dim moshi As Integer = Array.IndexOf(New String() {"0001", "0010", "0100", "1101"}, Mid(shuju, p, 4))
+            If moshi < 0 Then Exit Do
+            ' Hanzi mode carries a 4-bit subset after its indicator.
+            p += If(moshi = 3, 8, 4)
+            Dim geshu As Integer = Convert.ToInt32(Mid(shuju, p, kuan(moshi, zu)), 2)
+            p += kuan(moshi, zu)
+            Dim changdu As Integer = New Integer() {(geshu \ 3) * 10 + New Integer() {0, 4, 7}(geshu Mod 3), (geshu \ 2) * 11 + (geshu Mod 2) * 6, geshu * 8, geshu * 13}(moshi)
+            Dim duan As String = Mid(shuju, p, changdu)
+            p += changdu
+            Select Case moshi
+                Case 0 : wenben &= fshuzi(duan)
+                Case 1 : wenben &= fzmms(duan)
+                Case 2 : wenben &= fbazj(duan)
+                Case 3 : wenben &= fzwen(duan)
+            End Select
+        Loop
+        Form1.TextBox5.Text = wenben
+    End Sub
 #End Region
 End Module
