@@ -325,24 +325,25 @@ Partial Module QRCODE
     ''' ban get its EC level and version. Nothing when no symbol is found.
     ''' </summary>
     Public Function duqu(ByVal tu As Bitmap, ByRef ec As Integer, ByRef ban As Integer) As String
+        Dim hei = Function(x As Integer, y As Integer) tu.GetPixel(x, y).GetBrightness() < 0.5
         Dim x0 As Integer = -1
         Dim y0, x1 As Integer
         ' The first dark pixel, row by row, is the top-left corner of the top-left finder.
         For y0 = 0 To tu.Height - 1
             For x = 0 To tu.Width - 1
-                If tu.GetPixel(x, y0).GetBrightness() < 0.5 Then x0 = x : Exit For
+                If hei(x, y0) Then x0 = x : Exit For
             Next
             If x0 >= 0 Then Exit For
         Next
         If x0 < 0 Then Return Nothing
         x1 = x0
-        Do While x1 + 1 < tu.Width AndAlso tu.GetPixel(x1 + 1, y0).GetBrightness() < 0.5
+        Do While x1 + 1 < tu.Width AndAlso hei(x1 + 1, y0)
             x1 += 1
         Loop
         ' The finder is 7 modules wide; the last dark pixel of its top row ends the symbol.
         Dim v As Single = (x1 - x0 + 1) / 7
         For x = tu.Width - 1 To x1 Step -1
-            If tu.GetPixel(x, y0).GetBrightness() < 0.5 Then x1 = x : Exit For
+            If hei(x, y0) Then x1 = x : Exit For
         Next
         Dim side As Integer = CInt((x1 - x0 + 1) / v)
         If side < 21 Or side > 177 Or (side - 17) Mod 4 <> 0 Or y0 + x1 - x0 >= tu.Height Then Return Nothing
@@ -350,7 +351,7 @@ Partial Module QRCODE
         Dim shuzu(side - 1, side - 1) As Boolean
         For z = 0 To side - 1
             For z1 = 0 To side - 1
-                shuzu(z, z1) = tu.GetPixel(CInt(Int(x0 + (z1 + 0.5) * v)), CInt(Int(y0 + (z + 0.5) * v))).GetBrightness() < 0.5
+                shuzu(z, z1) = hei(CInt(Int(x0 + (z1 + 0.5) * v)), CInt(Int(y0 + (z + 0.5) * v)))
             Next
         Next
         ' The three finders with their separators must be as gs2 draws them.
