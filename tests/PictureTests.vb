@@ -1,5 +1,5 @@
 Public Class PictureTests
-    Private Shared Function Dark(ByVal b As Bitmap, ByVal x As Double, ByVal y As Double) As Boolean
+    Friend Shared Function Dark(ByVal b As Bitmap, ByVal x As Double, ByVal y As Double) As Boolean
         Return b.GetPixel(CInt(Math.Floor(x)), CInt(Math.Floor(y))).GetBrightness() < 0.5
     End Function
 
