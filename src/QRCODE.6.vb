@@ -20,12 +20,12 @@ Partial Module QRCODE
         ' Checks every 7-module run in both directions. Each dark-light-dark-dark-dark-light-dark
         ' match adds 40, because it looks like a finder pattern.
         For i = 0 To sdz - 6
-            For j = 0 To sdz - 6
+            For j = 0 To sdz
                 pd = shuzu(i, j) And Not shuzu(i + 1, j) And shuzu(i + 2, j) And shuzu(i + 3, j) And shuzu(i + 4, j) And Not shuzu(i + 5, j) And shuzu(i + 6, j)
                 If pd Then
                     sddf += 40
                 End If
-                pd = shuzu(i, j) And Not shuzu(i, j + 1) And shuzu(i, j + 2) And shuzu(i, j + 3) And shuzu(i, j + 4) And Not shuzu(i, j + 5) And shuzu(i, j + 6)
+                pd = shuzu(j, i) And Not shuzu(j, i + 1) And shuzu(j, i + 2) And shuzu(j, i + 3) And shuzu(j, i + 4) And Not shuzu(j, i + 5) And shuzu(j, i + 6)
                 If pd Then
                     sddf += 40
                 End If
@@ -72,7 +72,7 @@ Partial Module QRCODE
         ' every block is light, the mean is 0 and this gives NaN.
         zj3 = zj3 ^ 0.5 / zj2
         ym = 0 : xm = 0 : zj4 = 0
-        For i = 0 To sdz - 1
+        For i = 0 To sdz
             For j = 0 To sdz - 1
                 pd = shuzu(i, j) = shuzu(i, j + 1) : pd2 = shuzu(j, i) = shuzu(j + 1, i)
                 If pd Then
@@ -98,6 +98,10 @@ Partial Module QRCODE
                     End If
                 End If
             Next
+            ' The end of a row or column breaks its run too, so no run goes on into the next line.
+            If ym > 4 Then zj4 = zj4 + ym
+            If xm > 4 Then zj4 = zj4 + xm
+            ym = 0 : xm = 0
         Next
         zf = (zj3 * sdz * 2 + zj4 * 2)
         ' Each 5% that the dark share is away from half adds 10. For example, 60% dark adds 20.
