@@ -149,7 +149,10 @@ Partial Module QRCODE
             Next
         Next
         gfx.DrawString(Form1.TextBox1.Text, mFont, Brushes.Black, c1, v * (size + 8))
+        gfx.Dispose() : black.Dispose() : mFont.Dispose()
+        Dim jiutu As Image = Form1.PictureBox1.Image
         Form1.PictureBox1.Image = bitmap
+        If jiutu IsNot Nothing Then jiutu.Dispose()
 
         ' Zoom is used only when the image is wider than the box, so smaller images stay at 1:1.
         If bitmap.Width > Form1.PictureBox1.Width Then

@@ -11,6 +11,7 @@ Module transmap
     ''' </summary>
     Sub tranmap()
         Dim j As Integer = jd
+        Dim jiutu As Bitmap = bmp
         bmp = New Bitmap(CInt(bmpsize), CInt(bmpsize))
         gr = Graphics.FromImage(bmp)
         gr.FillRectangle(Brushes.White, 0, 0, CInt(bmpsize), CInt(bmpsize))
@@ -23,6 +24,8 @@ Module transmap
         gr.Dispose()
         pb = Nothing
         Form1.PictureBox1.Image = bmp
+        ' The turned copy made last time is no longer shown; bmps, the source, is kept.
+        If jiutu IsNot Nothing Then jiutu.Dispose()
         ' Zoom is used only when the square is wider than the box, so smaller images keep their
         ' real size.
         If bmp.Width > Form1.PictureBox1.Width Then
