@@ -1,4 +1,3 @@
-Imports MBarcode.classvar
 Partial Module QRCODE
 
     Public Function encode_rs(ByVal data() As Integer, ByVal g() As Integer)

@@ -5,7 +5,7 @@ Partial Module QRCODE
     ''' array is a reference type, so the caller's grid is changed as well as returned.
     ''' </summary>
     Function gs1(ByVal shuzu(,) As Boolean)
-        Dim edzedz, edzchazhi, banma As Byte
+        Dim edzedz, banma As Byte
         Dim bmchicun As Byte = shuzu.GetLength(0)
         ' Grid side is 17 + 4 * version, so a 25-cell side gives 2.
         banma = (bmchicun - 17) / 4
@@ -78,7 +78,7 @@ Partial Module QRCODE
     End Function
 
     Function gs2(ByVal shuzu(,) As Boolean)
-        Dim edzedz, edzchazhi, banma As Byte
+        Dim edzedz, banma As Byte
         Dim bmchicun As Byte = shuzu.GetLength(0)
         banma = (bmchicun - 17) / 4
         If banma = 1 Then

@@ -10,9 +10,6 @@ Module qrdecode
     ''' </summary>
     Function fshuzi(ByVal shuju As String)
         Dim ln As Integer = Len(shuju)
-        Dim wms As Integer '数字
-        Dim fwma As Integer
-        Dim fwmb As Integer
         Dim wm As String = ""
         Try
             For i = 1 To ln
@@ -38,8 +35,6 @@ Module qrdecode
     ''' </summary>
     Function fzmms(ByVal shuju As String)
         Dim ln As Integer = Len(shuju)
-        Dim wms As Integer '数字
-        Dim fwma As Integer
         Dim fwmb As Byte
         Dim wm As String = ""
         Try
@@ -60,9 +55,6 @@ Module qrdecode
     End Function
     Function fbazj(ByVal shuju As String)
         Dim ln As Integer = Len(shuju)
-        Dim wms As Integer '数字
-        Dim fwma As Integer
-        Dim fwmb As Integer
         Dim wm As String = ""
         Try
             For i = 1 To ln
@@ -84,8 +76,6 @@ Module qrdecode
         Dim wema As Integer
         Dim wemb As Integer
         Dim fwzf As Integer
-        Dim fwma As Integer
-        Dim fwmb As Integer
         Dim wm As String = ""
         Try
             For i = 1 To ln
