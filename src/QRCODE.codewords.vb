@@ -72,10 +72,10 @@ Partial Module QRCODE
     ''' passed array itself is changed.
     ''' </summary>
     Public Function yanmo(ByVal shuju(,) As Boolean, ByVal n As Byte)
-        Dim lenth As Byte = shuju.GetLength(0) - 1
-        Dim zhs(lenth, lenth) As Boolean
-        For z = 0 To lenth
-            For z1 = 0 To lenth
+        Dim len1 As Byte = shuju.GetLength(0) - 1
+        Dim zhs(len1, len1) As Boolean
+        For z = 0 To len1
+            For z1 = 0 To len1
                 Select Case n
                     Case 0 'A *依据(*表示二进制乘方)：(i+j)%2=0 （j是当前行，i当前列）
                         If ((z + z1) Mod 2 = 0) Then
@@ -212,15 +212,15 @@ Partial Module QRCODE
         Next
 
         ' In these eight cells, column 8 takes bits 8 down to 1 and row 8 takes bits 8 to 15.
-        For w = lenth - 7 To lenth   '最后 7 位置操作'2013.04.19 添加
+        For w = len1 - 7 To len1   '最后 7 位置操作'2013.04.19 添加
             '倒数第底部一行  倒数第根列操作
             shuju(w, 8) = CBool(Mid(gg, 9 - j, 1))
             shuju(8, w) = CBool(Mid(gg, j + 7, 1))
             j = j + 1
         Next
-        ' Cell (lenth-7, 8) is the fixed dark module. It must be set after the loop, because the
+        ' Cell (len1-7, 8) is the fixed dark module. It must be set after the loop, because the
         ' loop first writes a format bit there.
-        shuju(lenth - 7, 8) = True
+        shuju(len1 - 7, 8) = True
 
         c = Nothing
         st = Nothing
@@ -268,14 +268,14 @@ Partial Module QRCODE
                 q1 = 1
             End If
             For z = lendown To lenup Step zp '16到0步进1
-                For zzzzzzz = j To j - 1 Step -1  '2到1步进-1
-                    If shuzu(z, zzzzzzz) = False Then
+                For z1 = j To j - 1 Step -1  '2到1步进-1
+                    If shuzu(z, z1) = False Then
                         ' Free cells past the end of the string stay False, and k still counts
                         ' them.
                         If k < Len(shuju) + 1 Then
-                            readshuju(z, zzzzzzz) = Mid(shuju, k, 1)
+                            readshuju(z, z1) = Mid(shuju, k, 1)
                         Else
-                            readshuju(z, zzzzzzz) = False
+                            readshuju(z, z1) = False
                         End If
                         k = k + 1
                     End If
