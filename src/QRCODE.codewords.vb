@@ -73,7 +73,6 @@ Partial Module QRCODE
     ''' </summary>
     Public Function yanmo(ByVal shuju(,) As Boolean, ByVal n As Byte)
         Dim len1 As Byte = shuju.GetLength(0) - 1
-        Dim zhs(len1, len1) As Boolean
         For z = 0 To len1
             For z1 = 0 To len1
                 Select Case n
@@ -153,7 +152,6 @@ Partial Module QRCODE
         Dim gg As String = ""
         Dim i2 As Integer = 1
         Dim j As Integer = 1
-        Dim p As String = "0"  '第17位  前5位
         Select Case Form1.ComboBox2.SelectedIndex
             Case 0
                 st = "01"
@@ -222,18 +220,7 @@ Partial Module QRCODE
         ' loop first writes a format bit there.
         shuju(len1 - 7, 8) = True
 
-        c = Nothing
-        st = Nothing
-        x = Nothing
-        g = Nothing
-        gy = Nothing
-        id = Nothing
-        gg = Nothing
-        p = Nothing
-        i2 = Nothing
-        j = Nothing
-        zhs = gs2(shuju)
-        Return (zhs)
+        Return gs2(shuju)
     End Function
     ''' <summary>
     ''' Writes the '0'/'1' characters of shuju into the cells where shuzu is False, in two-column

@@ -110,9 +110,9 @@ Partial Module QRCODE
             shuzu((i - 1) / 8) = jz(Mid(shuju, i, 8), 2, 10)
         Next
 
-        ReDim miyue(jcmk(ec_level, j - 1) + (bbzrl(j - 1) - CShort(Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1)))) / (mkmz(ec_level, j - 1) + 1) - 1, mkmz(ec_level, j - 1) - sjmz(ec_level, j - 1) - 1)
+        ReDim miyue(jcmk(ec_level, j - 1) + (bbzrl(j - 1) - Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1))) / (mkmz(ec_level, j - 1) + 1) - 1, mkmz(ec_level, j - 1) - sjmz(ec_level, j - 1) - 1)
 
-        If bbzrl(j - 1) = CShort(Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1))) Then
+        If bbzrl(j - 1) = Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1)) Then
             layer = jcmk(ec_level, j - 1) - 1
             time = mkmz(ec_level, j - 1) - 1
             Dim tupian(layer, time) As Byte
@@ -142,11 +142,11 @@ Partial Module QRCODE
         Else
             ' Leftover codewords form extra blocks one codeword longer. With bbzrl 134, jcmk 2 and
             ' mkmz 33, that is 68/34 = 2 extra, so layer = 3 and there are four blocks.
-            layer = jcmk(ec_level, j - 1) + (bbzrl(j - 1) - CShort(Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1)))) / (mkmz(ec_level, j - 1) + 1) - 1
+            layer = jcmk(ec_level, j - 1) + (bbzrl(j - 1) - Int(jcmk(ec_level, j - 1)) * Int(mkmz(ec_level, j - 1))) / (mkmz(ec_level, j - 1) + 1) - 1
             time = mkmz(ec_level, j - 1)
             Dim tupian((layer), time) As Byte
 
-            For i = 0 To CShort(Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1))) - 1 Step sjmz(ec_level, j - 1)
+            For i = 0 To Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1)) - 1 Step sjmz(ec_level, j - 1)
                 For n = 0 To sjmz(ec_level, j - 1) - 1
                     tupian(i / sjmz(ec_level, j - 1), n) = shuzu(i + n)
                 Next
@@ -166,10 +166,10 @@ Partial Module QRCODE
             Next
             ' Each long block takes sjmz+1 data bytes after all the short blocks, and mz maps the
             ' offset to rows jcmk upward.
-            For i = CShort(Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1))) To shuzu.Length - 1 Step sjmz(ec_level, j - 1) + 1
+            For i = Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1)) To shuzu.Length - 1 Step sjmz(ec_level, j - 1) + 1
 
                 For n = 0 To sjmz(ec_level, j - 1)
-                    mz = (i - CShort(Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1)))) / (Int(sjmz(ec_level, j - 1)) + 1) + jcmk(ec_level, j - 1)
+                    mz = (i - Int(jcmk(ec_level, j - 1)) * Int(sjmz(ec_level, j - 1))) / (Int(sjmz(ec_level, j - 1)) + 1) + jcmk(ec_level, j - 1)
                     tupian(mz, n) = shuzu(i + n)
                 Next
             Next

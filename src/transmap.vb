@@ -2,7 +2,6 @@ Module transmap
     Public bmp As Bitmap
     Dim gr As Graphics
     Public jd As Integer = 0
-    Dim pb As New Point
     Public po As PointF
     Public bmpsize As Single
     Public bmps As Bitmap
@@ -10,7 +9,6 @@ Module transmap
     ''' Draws bmps turned by jd degrees onto a white square bmpsize wide, then shows it.
     ''' </summary>
     Sub tranmap()
-        Dim j As Integer = jd
         Dim jiutu As Bitmap = bmp
         bmp = New Bitmap(CInt(bmpsize), CInt(bmpsize))
         gr = Graphics.FromImage(bmp)
@@ -18,11 +16,10 @@ Module transmap
         ' Moving the origin to the centre before rotating, and back afterwards, makes the image
         ' pivot on the middle instead of the corner.
         gr.TranslateTransform(bmpsize / 2, bmpsize / 2)
-        gr.RotateTransform(j)
+        gr.RotateTransform(jd)
         gr.TranslateTransform(-bmpsize / 2, -bmpsize / 2)
         gr.DrawImage(bmps, po.X, po.Y)
         gr.Dispose()
-        pb = Nothing
         Form1.PictureBox1.Image = bmp
         ' The turned copy made last time is no longer shown; bmps, the source, is kept.
         If jiutu IsNot Nothing Then jiutu.Dispose()
