@@ -58,7 +58,7 @@ Module qrdecode
         Dim wm As String = ""
         Try
             For i = 1 To ln
-                wm = wm & Chr(CInt(Int(jz(Mid(shuju, i, 8), 2, 10)))).ToString
+                wm = wm & Chr(CInt(Int(jz(Mid(shuju, i, 8), 2, 10))))
                 i = i + 7
             Next
             Return wm
